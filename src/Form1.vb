@@ -109,7 +109,8 @@ Public Class Form1
                 ' Each attempt waits up to fatorTempo * 5 = 10 seconds for a reply.
                 While (ValidData = 0 AndAlso startTime.AddSeconds(fatorTempo * 5) > Now)
                     Application.DoEvents()
-                    readout = SerialPort2.ReadExisting 'desprezo caracteres errados
+                    ' Under Mono, ReadExisting waits for a byte when none is buffered, so read only what is there.
+                    readout = If(SerialPort2.BytesToRead > 0, SerialPort2.ReadExisting, "") 'desprezo caracteres errados
                     If readout <> "" Then
                         Threading.Thread.Sleep(100)
                         ' Keep reading while bytes keep arriving. The reply is taken as complete
@@ -173,7 +174,7 @@ Public Class Form1
                 While (ValidData = 0 And startTime.AddSeconds(fatorTempo * 5) > Now)
                     Application.DoEvents()
                     Application.DoEvents()
-                    readout = SerialPort2.ReadExisting 'desprezo caracteres errados
+                    readout = If(SerialPort2.BytesToRead > 0, SerialPort2.ReadExisting, "") 'desprezo caracteres errados
                     If readout <> "" Then
                         Threading.Thread.Sleep(100)
                         While SerialPort2.BytesToRead > 0
