@@ -67,11 +67,11 @@ Public Class Form1
             Dim serialNumber As String
             ReDim dados(1)
             serialNumber = TBoxNContador.Text
-            ' The frame layout assumes exactly 8 digits: "/?" + 8 digits + "!" + CR LF = 13 bytes.
-            ' For example, "1234" becomes "00001234" in bytes 2 to 9, with "!" landing in byte 10.
+            ' The frame is "/?" + the digits + "!" + CR LF, sized to the number. A number shorter than
+            ' 8 digits is padded, for example "1234" becomes "00001234" in bytes 2 to 9, with "!" in byte 10.
             serialNumber = serialNumber.PadLeft(8, "0")
-            ' 3 bytes inicial + 8 digitos serial + !
-            ReDim dados(12)
+            ' 2 bytes inicial + digitos serial + ! + CR LF
+            ReDim dados(serialNumber.Length + 4)
             dados(0) = &H2FS '  /
             dados(1) = &H3FS '  ?
             ' copiar o serial + FIM
@@ -79,8 +79,8 @@ Public Class Form1
                 dados(i + 2) = Asc(serialNumber.Substring(i, 1))
             Next
             dados(2 + serialNumber.Length) = &H21S '  !
-            dados(11) = &HDS ' CR
-            dados(12) = &HAS ' LF
+            dados(3 + serialNumber.Length) = &HDS ' CR
+            dados(4 + serialNumber.Length) = &HAS ' LF
 
             'limpar data flag
             tentativa = 0
@@ -140,9 +140,9 @@ Public Class Form1
             ReDim dados(5)
             dados(0) = &H6S '  ACK
             dados(1) = &H30S '  0
-            ' Index 4 is the character right after "/ACE" when the reply begins with it. That
-            ' character is echoed back in the acknowledgement to pick the data rate.
-            dados(2) = Asc(readout.Substring(4, 1))
+            ' The character right after "/ACE", wherever the reply holds it, is echoed back in the
+            ' acknowledgement to pick the data rate.
+            dados(2) = Asc(readout.Substring(readout.IndexOf("/ACE") + 4, 1))
             dados(3) = &H30S '  0
             dados(4) = &HDS ' CR
             dados(5) = &HAS ' LF
@@ -169,6 +169,9 @@ Public Class Form1
 
                 ' valida transmissao e receção de dados
                 Threading.Thread.Sleep(100)
+                ' The meter answers at the rate picked in the acknowledgement: "0" is 300 baud and
+                ' each next character doubles it.
+                SerialPort2.BaudRate = 300 * 2 ^ (dados(2) - &H30)
                 startTime = Now
                 readout = "No Reply"
                 While (ValidData = 0 And startTime.AddSeconds(fatorTempo * 5) > Now)

@@ -109,6 +109,12 @@ Public Class Form1Tests
         Assert.False(form.SerialPort2.IsOpen)
         Assert.True(InputsEnabled())
         Assert.False(form.Timer1.Enabled)
+        ' Signed on at another rate, the port moves to the rate that the acknowledgement picks.
+        form.CBoxBaud.SelectedItem = "19200"
+        form.BtEnviarDados.PerformClick()
+        Assert.Contains("0.0.0(00001234)", form.TBoxResultado.Text)
+        Assert.Equal(9600, form.SerialPort2.BaudRate)
+        Assert.Empty(messages)
     End Sub
 
     <Fact>
@@ -133,10 +139,12 @@ Public Class Form1Tests
     <Fact>
     Public Sub NumberTheMeterDoesNotAnswer_ShowsCommunicationError()
         Start()
-        Fill("87654321")
+        ' A number longer than 8 digits goes out whole, still ending in "!" CR LF.
+        Fill("9876543210")
         form.BtEnviarDados.PerformClick()
         Assert.Equal({"Communication Error"}, messages)
         Assert.True(InputsEnabled())
+        Assert.EndsWith(" -  0x2F 0x3F 0x39 0x38 0x37 0x36 0x35 0x34 0x33 0x32 0x31 0x30 0x21 0x0D 0x0A" & vbCrLf, form.RichTextBox1.Text)
     End Sub
 
     <Fact>
@@ -157,10 +165,6 @@ Public Class Form1Tests
         Fill("1234", vanished)
         form.BtEnviarDados.PerformClick()
         Assert.True(InputsEnabled())
-        ' A meter number too long for the 13-byte frame.
-        Fill("123456789012")
-        form.BtEnviarDados.PerformClick()
-        Assert.True(InputsEnabled())
-        Assert.Equal({openError, New IndexOutOfRangeException().Message}, messages)
+        Assert.Equal({openError}, messages)
     End Sub
 End Class
